@@ -316,9 +316,9 @@ Public Module MyUtil
         Dim iSlash, i As Integer
         GetPath = ""
         If File <> "" Then
-            ' The result has no trailing backslash: "C:\a\b.txt" gives "C:\a", "C:file" gives
+            ' The result has no trailing "\" or "/": "C:\a\b.txt" gives "C:\a", "C:file" gives
             ' "C:", and "file" gives "".
-            iSlash = InStrRev(File, "\")
+            iSlash = Math.Max(InStrRev(File, "\"), InStrRev(File, "/"))
             If iSlash > 0 Then
                 GetPath = Mid(File, 1, iSlash - 1)
             Else

@@ -84,11 +84,11 @@ Friend Class frmMain
         cmbNeighId.Items.AddRange(myData.NeighborhoodNames)
 
         myRec.Description = txtDescription.Text
-        ' The report's city is shown even when a stored record was just displayed, replacing that
-        ' record's city.
-        txtCity.Text = myPopulation
 
         cmbNeighId.Text = myRec.Id
+        ' The report's city is shown even when a stored record was just displayed, replacing that
+        ' record's city. It is set after the Id, whose selection in the list searches it again.
+        txtCity.Text = myPopulation
         Me.ActiveControl = cmbNeighId
 
     End Sub
@@ -287,12 +287,14 @@ Friend Class frmMain
             iLocation = 1
             myRec.Id = cmbNeighId.Text
             iLocation = 2
-            lblStatus.Text = CStr(IIf(myData.Search(myRec), "Record found.", "Record not found."))
+            Dim bFound As Boolean = myData.Search(myRec)
             iLocation = 3
             ' Runs whether or not the search found the Id.
             myData.FillNeighRec(myRec, False)
             iLocation = 4
             DisplayData(myRec)
+            ' Set after DisplayData, which clears the status.
+            lblStatus.Text = CStr(IIf(bFound, "Record found.", "Record not found."))
             iLocation = 5
             EnableButtons()
         Catch ex As NullReferenceException
@@ -770,6 +772,8 @@ Friend Class frmMain
     ''' Only a selection from the list searches; typed text waits for the Search button.
     ''' </summary>
     Private Sub cmbNeighId_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles cmbNeighId.SelectedIndexChanged
+        ' Removing the selected Id from the list leaves no selection, which Mono reports here too.
+        If cmbNeighId.SelectedIndex < 0 Then Exit Sub
         btnSearch_Click(sender, e)
 
     End Sub
