@@ -8,12 +8,13 @@ Public Class RecordTests
         main.btnSearch.PerformClick()
         Assert.Equal("Record found.", main.lblStatus.Text)
         Assert.Equal("Neighborhood ALPHA", main.txtDescription.Text)
-        main.cmbNeighId.Text = "GAMMA"
+        main.cmbNeighId.Text = "A0"
         main.btnSearch.PerformClick()
         Assert.Equal("Record not found.", main.lblStatus.Text)
-        main.cmbNeighId.SelectedItem = "ALPHA"
-        Assert.Equal("Record found.", main.lblStatus.Text)
         Assert.Equal("Neighborhood ALPHA", main.txtDescription.Text)
+        main.cmbNeighId.SelectedItem = "BETA"
+        Assert.Equal("Record found.", main.lblStatus.Text)
+        Assert.Equal("Neighborhood BETA", main.txtDescription.Text)
         main.btnClose.PerformClick()
     End Sub
 
