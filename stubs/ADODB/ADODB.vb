@@ -65,7 +65,7 @@ End Class
 
 ''' <summary>
 ''' A table-direct recordset: its rows are walked in the order of the Index column, compared
-''' without case. Position -1 is BOF and RowCount is EOF.
+''' without case. Position -1 is BOF and Rows.Count is EOF; moving past them throws, as in ADO.
 ''' </summary>
 Public Class Recordset
     Public ActiveConnection As Connection
@@ -132,12 +132,10 @@ Public Class Recordset
     End Sub
 
     Public Sub MoveNext()
-        If EOF AndAlso Not bDeleted Then MoveTo(-2)
         MoveTo(If(bDeleted, Position, Position + 1))
     End Sub
 
     Public Sub MovePrevious()
-        If BOF Then MoveTo(-2)
         MoveTo(Position - 1)
     End Sub
 
