@@ -12,43 +12,38 @@ Public Module Convert
     ''' Of each Id the greatest record (CompareTo: date, then how complete the form is) is stored.
     ''' </summary>
     Public Sub ConvertAll(ByVal RecordCount As Integer)
-        Dim szFiles As New List(Of String)
+        ' The forms of the files found; "" stands for Neigh.dat.
         Dim szForms As New List(Of String)
         Dim recs As New List(Of NeighborhoodRecord)
         Dim rec As NeighborhoodRecord
 
         If RecordCount > 0 Then Exit Sub
 
-        If File.Exists(DataFolder & "Neigh.dat") Then
-            szFiles.Add("Neigh.dat")
-            szForms.Add("")
-        End If
+        If File.Exists(DataFolder & "Neigh.dat") Then szForms.Add("")
         For Each szForm As String In Split(MyUtil.NeighProfileKeys("OldFields"), vbNullChar)
-            If szForm <> "" AndAlso File.Exists(DataFolder & szForm & ".dat") Then
-                szFiles.Add(szForm & ".dat")
-                szForms.Add(szForm)
-            End If
+            If szForm <> "" AndAlso File.Exists(DataFolder & szForm & ".dat") Then szForms.Add(szForm)
         Next
-        If szFiles.Count = 0 Then Exit Sub
+        If szForms.Count = 0 Then Exit Sub
 
         Status.Show()
-        Status.InitializeBar(szFiles.Count)
+        Status.InitializeBar(szForms.Count)
         Status.SetPhase("Reading Old Neighborhood Files")
-        For Ndx As Integer = 0 To szFiles.Count - 1
-            Status.SetTask(szFiles(Ndx))
+        For Each szForm As String In szForms
+            Dim szFile As String = If(szForm = "", "Neigh", szForm) & ".dat"
+            Status.SetTask(szFile)
             rec = New NeighborhoodRecord()
-            If szForms(Ndx) = "" Then
-                Using inFile As New FileStream(DataFolder & szFiles(Ndx), FileMode.Open, FileAccess.Read)
+            If szForm = "" Then
+                Using inFile As New FileStream(DataFolder & szFile, FileMode.Open, FileAccess.Read)
                     Do While rec.Read(inFile, True)
                         recs.Add(rec)
                         rec = New NeighborhoodRecord()
                     Loop
                 End Using
             Else
-                Dim inData() As Byte = File.ReadAllBytes(DataFolder & szFiles(Ndx))
+                Dim inData() As Byte = File.ReadAllBytes(DataFolder & szFile)
                 Dim position As Integer = 0
-                Do While rec.ReadAndConvert(inData, position, szForms(Ndx))
-                    rec.FormName = szForms(Ndx)
+                Do While rec.ReadAndConvert(inData, position, szForm)
+                    rec.FormName = szForm
                     recs.Add(rec)
                     rec = New NeighborhoodRecord()
                 Loop

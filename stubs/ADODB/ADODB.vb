@@ -140,10 +140,8 @@ Public Class Recordset
     End Sub
 
     Public Sub Seek(ByVal KeyValues As Object, ByVal SeekOption As SeekEnum)
-        Position = Rows.FindIndex(Function(row) String.Compare(Key(row), CStr(KeyValues), StringComparison.OrdinalIgnoreCase) >= 0)
-        If Position < 0 Then Position = Rows.Count
-        NewRow = Nothing
-        bDeleted = False
+        Dim found As Integer = Rows.FindIndex(Function(row) String.Compare(Key(row), CStr(KeyValues), StringComparison.OrdinalIgnoreCase) >= 0)
+        MoveTo(If(found < 0, Rows.Count, found))
     End Sub
 
     Public Sub AddNew()
