@@ -297,7 +297,7 @@ Public Module MyUtil
     Public Function ExtractString(ByRef ByteArray() As Byte, ByVal offset As Integer, ByVal length As Integer) As String
         Dim curChar As Integer
         Dim OutChars() As Char
-        If length >= 0 Or (offset >= 0 And offset < ByteArray.Length) Then
+        If length >= 0 And (offset >= 0 And offset < ByteArray.Length) Then
             ' The length is clipped at the array end: with 10 bytes, offset 8 and length 5, two
             ' characters come back. Unlike ReadString, nulls are kept.
             If offset + length > ByteArray.Length Then length = ByteArray.Length - offset
@@ -440,7 +440,7 @@ ErrorHandler:
 
             'Only show and error if it is an error other than file not found.  (Removed because file might not exist yet but it will be opened later
             'by another report at a higher level.  Added test that file doesn't exist because sometimes a -1 value tests true in ANSI C.  File not found should also return 2.
-            If Not (Result = 2) Or Not System.IO.File.Exists(File) Then
+            If Not (Result = 2) Or System.IO.File.Exists(File) Then
                 MsgBox(Cmd, vbOKOnly, "Error Displaying File")
             End If
         End If

@@ -486,8 +486,8 @@ Public Class NeighDatabase
 
 
         ' Find the record to be updated.
-        records.Seek(rec.Id, SeekEnum.adSeekAfterEQ)
-        records2.Seek(rec.Id, SeekEnum.adSeekAfterEQ)
+        records.Seek(Microsoft.VisualBasic.Left(rec.Id, NeighNameLen), SeekEnum.adSeekAfterEQ)
+        records2.Seek(Microsoft.VisualBasic.Left(rec.Id, NeighNameLen), SeekEnum.adSeekAfterEQ)
 
         ' Indicate whether the search was successful.
         If records.EOF Then
@@ -594,6 +594,8 @@ Public Class NeighDatabase
                 .Open("Neighborhoods", , , , ADODB.CommandTypeEnum.adCmdTableDirect)
             End With
 
+            ' The nested Open above opened records2 on the fresh copy already.
+            records2.Close()
             records2 = New Recordset
             With records2
                 .ActiveConnection = myConn

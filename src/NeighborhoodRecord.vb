@@ -377,9 +377,8 @@ Public Class NeighborhoodRecord : Implements IComparable, ICloneable
             End If
 
             For Each D In rec.Fields
-                ' Non-empty values of rec replace same-named values here, while empty ones never
-                ' overwrite.
-                If D.Value <> "" Then
+                ' Fields already here keep their values, and empty values of rec are not added.
+                If D.Value <> "" AndAlso Not Fields.ContainsKey(D.Key) Then
                     Me.SetField(D.Key, D.Value)
                 End If
             Next D
@@ -505,7 +504,7 @@ Public Class NeighborhoodRecord : Implements IComparable, ICloneable
             PosEnd = position + inData(position) + (inData(position + 1) * 256) - 7
             position = position + 2
 
-            Do Until PosEnd >= inData.Length - 1
+            Do Until PosEnd >= inData.Length - 5
                 If inData(PosEnd) = 64 AndAlso inData(PosEnd + 1) = 69 AndAlso inData(PosEnd + 2) = 79 _
                         AndAlso inData(PosEnd + 3) = 83 AndAlso inData(PosEnd + 4) = 64 AndAlso inData(PosEnd + 5) = 0 Then
                     Exit Do

@@ -157,6 +157,8 @@ Friend Class frmMain
             ' assigned after it.
             myRec.Id = cmbNeighId.Text
             myRec.Description = txtDescription.Text
+            ' A form without tags was reported by FillRecordFromTra, and nothing is stored.
+            If FieldToIFX.Count = 0 Then Exit Sub
             myRec.MakeBlob()
             If myData.Insert(myRec, False) Then
                 cmbNeighId.Items.Add(myRec.Id)
@@ -187,6 +189,8 @@ Friend Class frmMain
             ' NeighDBID.
             myRec.Id = cmbNeighId.Text
             myRec.Description = txtDescription.Text
+            ' A form without tags was reported by FillRecordFromTra, and nothing is stored.
+            If FieldToIFX.Count = 0 Then Exit Sub
             ' The City box is used only when the report gave no CITY value.
             If myRec.GetField("CITY") = "" Then
                 myRec.SetField("CITY", txtCity.Text)
@@ -615,9 +619,9 @@ Friend Class frmMain
             End If
 
             myDDE.Poke("Offscrn|City", myRec.GetField("CITY"))
-            myDDE.Poke("Offscr|Stateprov", myRec.GetField("STATEPROV"))
-            myDDE.Poke("Offscr|Zip", myRec.GetField("ZIP"))
-            myDDE.Poke("Offscr|County", myRec.GetField("COUNTY"))
+            myDDE.Poke("Offscrn|Stateprov", myRec.GetField("STATEPROV"))
+            myDDE.Poke("Offscrn|Zip", myRec.GetField("ZIP"))
+            myDDE.Poke("Offscrn|County", myRec.GetField("COUNTY"))
             ' Writing the Id into the report lets the next start of this program find the record
             ' through NeighDBID.
             myDDE.Poke("Offscrn|NeighDBID", myRec.Id)

@@ -113,6 +113,21 @@ Public Class ConvertTests
         Assert.False(rec.Fields.ContainsKey("LOCATION:"))
         Assert.Equal(data.Count, position)
         Assert.False(rec.ReadAndConvert(data.ToArray(), position, "LAR"))
+        Assert.Equal("", MyUtil.ExtractString(data.ToArray(), data.Count + 2, 3))
+        ' A file cut short inside the end marker.
+        Dim cut = OldRecord("ASH", "Ashton", "", "", "")
+        position = 0
+        Assert.True(rec.ReadAndConvert(cut.Take(cut.Length - 1).ToArray(), position, "LAR"))
+        Assert.Equal("Ashton", rec.GetField("CITY"))
+    End Sub
+
+    <Fact>
+    Public Sub MergeFieldsAddsOnlyTheFieldsNotHeldYet()
+        Dim rec = Record("A", "3/1/2006", "LAR", "", "Ayton")
+        Dim stored = Record("A", "1/1/2005", "LAR", "", "Beeville")
+        stored.SetField("ZIP", "62701")
+        rec.MergeFields(stored)
+        Assert.Equal({"Ayton", "62701"}, {rec.GetField("CITY"), rec.GetField("ZIP")})
     End Sub
 
     <Fact>

@@ -2,7 +2,9 @@ Public Class RecordTests
     <Fact>
     Public Sub SearchFindsTheTypedOrPickedId()
         Program.Reset()
-        Program.Store("ALPHA", "BETA")
+        ' An Id longer than the stored key is found by the key's length.
+        Dim longId = "LONG" & New String("x"c, 56)
+        Program.Store("ALPHA", "BETA", longId)
         Dim main = Program.Start()
         main.cmbNeighId.Text = "alpha"
         main.btnSearch.PerformClick()
@@ -15,6 +17,9 @@ Public Class RecordTests
         main.cmbNeighId.SelectedItem = "BETA"
         Assert.Equal("Record found.", main.lblStatus.Text)
         Assert.Equal("Neighborhood BETA", main.txtDescription.Text)
+        main.cmbNeighId.Text = longId
+        main.btnSearch.PerformClick()
+        Assert.Equal("Record found.", main.lblStatus.Text)
         main.btnClose.PerformClick()
     End Sub
 

@@ -78,14 +78,20 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub LoadIntoAFormWithoutTagsSaysItIsNotSupported()
+    Public Sub InsertUpdateAndLoadWithAFormWithoutTagsSayItIsNotSupported()
         Program.Reset()
         Program.Store("A")
         Program.SetReportItem("MajorForm", "1004")
         Dim main = Program.Start()
+        main.cmbNeighId.Text = "B"
+        main.btnInsert.PerformClick()
+        main.cmbNeighId.Text = "A"
+        main.btnUpdate.PerformClick()
         main.btnLoad.PerformClick()
-        Assert.Equal({"The Uniform Residential Appraisal Report (form 1004) is not supported by the Neighborhood Database."}, Program.Messages)
+        Dim message = "The Uniform Residential Appraisal Report (form 1004) is not supported by the Neighborhood Database."
+        Assert.Equal({message, message, message}, Program.Messages)
         Assert.Equal("X", Program.ReportItem("FIELD_TEXT|Suburban"))
+        Assert.Equal({"A"}, Program.Ids("Neighborhoods"))
     End Sub
 
     <Fact>
