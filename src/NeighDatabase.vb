@@ -445,16 +445,16 @@ Public Class NeighDatabase
 
     Private Sub ClearCheckBoxes()
         Dim Ndx As Integer
-        Dim Size() As String = Nothing
+        Dim Tags() As String = Nothing
         Dim szCurrentForm As String
-        szCurrentForm = CStr(MyUtil.GetNeighSection(frmMain.szMajorForm, Nothing, Size))
+        szCurrentForm = CStr(MyUtil.GetNeighSection(frmMain.szMajorForm, Nothing, Tags))
 
-        For Ndx = 0 To Size.GetUpperBound(0)
-            If InStr(Size(Ndx), ":") > 0 Then
-                Dim nPos As Integer = InStr(Size(Ndx), ":")
+        For Ndx = 0 To Tags.GetUpperBound(0)
+            If InStr(Tags(Ndx), ":") > 0 Then
+                Dim nPos As Integer = InStr(Tags(Ndx), ":")
                 ' The tag keeps its trailing colon, so "GAS:PUBLIC" clears column "GAS:". This
                 ' matches the names ConvertDatabase writes checkbox values under.
-                Dim sTag As String = Microsoft.VisualBasic.Left(Size(Ndx), nPos)
+                Dim sTag As String = Microsoft.VisualBasic.Left(Tags(Ndx), nPos)
                 Try
                     If InStr(Columns2List, "," & sTag & ",") = 0 Then
                         records.Fields(sTag).Value = ""
@@ -698,7 +698,7 @@ Public Class NeighDatabase
     ReadOnly Property NeighborhoodNames() As String()
         Get
             Dim Ndx As Integer
-            Dim kk As NeighborhoodRecord
+            Dim recCurrent As NeighborhoodRecord
             Dim szCurrentKey As String
             Dim szNames() As String
 
@@ -712,9 +712,9 @@ Public Class NeighDatabase
                     szNames(Ndx) = CStr(records.Fields(szNeigh).Value)
                     MoveNext(Nothing)
                 Next
-                kk = New NeighborhoodRecord()
-                kk.Id = szCurrentKey
-                Search(kk)
+                recCurrent = New NeighborhoodRecord()
+                recCurrent.Id = szCurrentKey
+                Search(recCurrent)
             Else
                 szNames = New String() {}
             End If

@@ -19,7 +19,7 @@ Friend Class frmMain
 
     Private Sub frmMain_Load(sender As Object, e As System.EventArgs) Handles Me.Load
         Dim iLoc As Int32
-        Dim myPopulation As String
+        Dim myCity As String
         Dim myText As String
         Dim myDDEConfig As Sfrep.Lib.Tra.TraConfig
         Dim Appr As Process
@@ -65,7 +65,7 @@ Friend Class frmMain
         myData = New NeighDatabase
         Call Convert.ConvertAll(myData.count)
 
-        myPopulation = myDDE.Request("FIELD_TEXT|City")
+        myCity = myDDE.Request("FIELD_TEXT|City")
         ' If the stored Id is not in the database, it is cleared so the record buttons stay
         ' disabled.
         myRec.Id = myDDE.Request("Offscrn|NeighDBID")
@@ -88,7 +88,7 @@ Friend Class frmMain
         cmbNeighId.Text = myRec.Id
         ' The report's city is shown even when a stored record was just displayed, replacing that
         ' record's city. It is set after the Id, whose selection in the list searches it again.
-        txtCity.Text = myPopulation
+        txtCity.Text = myCity
         Me.ActiveControl = cmbNeighId
 
     End Sub
@@ -468,12 +468,12 @@ Friend Class frmMain
     Private Sub FillNeighGroupFromRec(myRec As NeighborhoodRecord)
         Dim myKeyPair As System.Collections.Generic.KeyValuePair(Of String, String)
         Dim i As Int32
-        Dim myNeighId As String
+        Dim myCommentText As String
         Dim myData As String
         Dim myComment As String
         Dim myCommentTag As String
         Dim myLandUseField As String
-        Dim SaveSection As String
+        Dim SaveLogSilent As String
         Dim bIgnoreComments As Boolean
         Dim myTagField As String
         Dim LandUseSpecialTags() As String
@@ -495,7 +495,7 @@ Friend Class frmMain
 
             ' LogSilent is set to "1" while posting and restored to its saved value after the
             ' final command message.
-            SaveSection = MyUtil.ProfileString(szTraIni, "Options", "LogSilent")
+            SaveLogSilent = MyUtil.ProfileString(szTraIni, "Options", "LogSilent")
 
             MyUtil.WriteProfileString(szTraIni, "Options", "LogSilent", "1")
 
@@ -642,19 +642,19 @@ Friend Class frmMain
 
             RunMacro("SendCommandMessage 248")
 
-            MyUtil.WriteProfileString(szTraIni, "Options", "LogSilent", SaveSection)
+            MyUtil.WriteProfileString(szTraIni, "Options", "LogSilent", SaveLogSilent)
 
             ' Runs after posting. For each comment whose tag maps back to the same base field, the
             ' marker is appended to the field text when the report holds comment text for that
             ' field. The match is case-insensitive, so an existing marker is not added twice. No
             ' space is inserted: "Stable" becomes "Stable*** See Additional Comments ***".
             For Each myKeyPair In CommentToIFX
-                myNeighId = ""
+                myCommentText = ""
                 myData = ""
                 If IFXToField.ContainsKey(myKeyPair.Value) Then
                     If (IFXToField(myKeyPair.Value) = myKeyPair.Key) Then
-                        myNeighId = myDDE.Request("COMMENT_TEXT|" & myKeyPair.Key)
-                        If Not myNeighId = "" Then
+                        myCommentText = myDDE.Request("COMMENT_TEXT|" & myKeyPair.Key)
+                        If Not myCommentText = "" Then
                             'Got a comment
                             myData = myDDE.Request("FIELD_TEXT|" & myKeyPair.Key)
                             If InStr(myData, "*** See Additional Comments ***", CompareMethod.Text) = 0 Then
@@ -782,7 +782,7 @@ Friend Class frmMain
 
     End Sub
 
-    Private Sub mnuAbout_Click(sender As System.Object, e As System.EventArgs) Handles ToolStripMenuItem2.Click
+    Private Sub mnuAbout_Click(sender As System.Object, e As System.EventArgs) Handles mnuAbout.Click
         My.Forms.AboutForm.Show()
     End Sub
 

@@ -5,7 +5,7 @@ Public Class HelpTests
     Public Sub AboutShowsTheVersion()
         Program.Reset()
         Dim main = Program.Start()
-        main.ToolStripMenuItem2.PerformClick()
+        main.mnuAbout.PerformClick()
         Dim about = Global.NeighborhoodDatabase.My.MyProject.Forms.AboutForm
         Application.DoEvents()
         Assert.True(about.Visible)
