@@ -22,12 +22,8 @@ Public Module MyUtil
 
     'Utility function for compatibility with Access
     Public Function WriteProfileString(ByVal iniFile As String, ByVal section As String, ByVal entry As String, ByVal value As String) As Boolean
-        Dim lResult As Integer, bResult As Boolean
-
-        lResult = WritePrivateProfileString(section, entry, value, iniFile)
         ' Any nonzero result from the API becomes True.
-        bResult = lResult
-        WriteProfileString = bResult
+        WriteProfileString = WritePrivateProfileString(section, entry, value, iniFile)
     End Function
 
     'Utility function for compatibility with Access
@@ -35,7 +31,7 @@ Public Module MyUtil
         Dim sRetVal As String = ""
         ' If any of the three arguments is empty, "" is returned without reading the file.
         If Len(iniFile) > 0 And Len(section) > 0 AndAlso Len(entry) > 0 Then
-            Dim sBuffer As String, lBufferSize As Integer, lResult As Integer
+            Dim sBuffer As String, lResult As Integer
             sBuffer = StrDup(1024, vbNullChar)
             lResult = GetPrivateProfileString(section, entry, "", sBuffer, Len(sBuffer), iniFile)
             ' The return value is the count of characters copied, without the terminating null;
@@ -94,7 +90,6 @@ Public Module MyUtil
     Public Function TranslateNeighFormName(ByVal CurForm As String) As String
         Dim SearchForm As String
         Dim NewFormName As String = ""
-        Dim ReturnedFormName As String
         ' CurForm must not be empty, because Asc raises an error on "". Prefixes are matched
         ' case-insensitively, so "anvl2" gives "LAR".
         Select Case Asc(CurForm)
@@ -115,8 +110,7 @@ Public Module MyUtil
                 End Select
         End Select
         ' An unmatched name comes back unchanged, in its original case.
-        ReturnedFormName = IIf(NewFormName <> "", NewFormName, CurForm)
-        Return ReturnedFormName
+        Return IIf(NewFormName <> "", NewFormName, CurForm)
     End Function
 
     Public Function GetNeighSectionNames() As String

@@ -311,12 +311,12 @@ Public Class NeighDatabase
             ' paired.
             records.AddNew()
             errLog.LogEvent("Inserting " & rec.Id & " into database.", Logger.LogMsgType.LogInformation)
-            records.Fields(szNeigh).Value = CStr(Microsoft.VisualBasic.Left(rec.Id, NeighNameLen))
+            records.Fields(szNeigh).Value = Microsoft.VisualBasic.Left(rec.Id, NeighNameLen)
             records.Fields(szDate).Value = rec.DateModified
-            records.Fields(szDescription).Value = CStr(Microsoft.VisualBasic.Left(rec.Description, DescriptionLen))
-            records.Fields(szAppraiser).Value = CStr(Microsoft.VisualBasic.Left(rec.Appraiser, ApprNameLen))
+            records.Fields(szDescription).Value = Microsoft.VisualBasic.Left(rec.Description, DescriptionLen)
+            records.Fields(szAppraiser).Value = Microsoft.VisualBasic.Left(rec.Appraiser, ApprNameLen)
             records2.AddNew()
-            records2.Fields(szNeigh).Value = CStr(Microsoft.VisualBasic.Left(rec.Id, NeighNameLen))
+            records2.Fields(szNeigh).Value = Microsoft.VisualBasic.Left(rec.Id, NeighNameLen)
         Catch exc As Exception
         End Try
 
@@ -334,7 +334,7 @@ Public Class NeighDatabase
             ' Fields with no entry in FieldLengths, or a length of 0, are never truncated.
             ' With length 10, a 15-character value keeps its first 10 characters.
             If nFieldLen > 0 And nFieldLen < Len(sValue) Then
-                sValue = CStr(Microsoft.VisualBasic.Left(sValue, nFieldLen))
+                sValue = Microsoft.VisualBasic.Left(sValue, nFieldLen)
             End If
 
             Try
@@ -382,13 +382,12 @@ Public Class NeighDatabase
 
         End If
         ' Record was in data base so update existing one
-        records.Fields(szNeigh).Value = CStr(Microsoft.VisualBasic.Left(rec.Id, NeighNameLen))
+        records.Fields(szNeigh).Value = Microsoft.VisualBasic.Left(rec.Id, NeighNameLen)
         records.Fields(szDate).Value = rec.DateModified
-        records.Fields(szDescription).Value = CStr(Microsoft.VisualBasic.Left(rec.Description, DescriptionLen))
-        records.Fields(szAppraiser).Value = CStr(Microsoft.VisualBasic.Left(rec.Appraiser, ApprNameLen))
+        records.Fields(szDescription).Value = Microsoft.VisualBasic.Left(rec.Description, DescriptionLen)
+        records.Fields(szAppraiser).Value = Microsoft.VisualBasic.Left(rec.Appraiser, ApprNameLen)
 
-        records2.Fields(szNeigh).Value = CStr(Microsoft.VisualBasic.Left(rec.Id, NeighNameLen))
-        records2.Fields(szNeigh).Value = CStr(Microsoft.VisualBasic.Left(rec.Id, NeighNameLen))
+        records2.Fields(szNeigh).Value = Microsoft.VisualBasic.Left(rec.Id, NeighNameLen)
         ' Clear out checkboxes
         ClearCheckBoxes()
 
@@ -401,7 +400,7 @@ Public Class NeighDatabase
             If FieldLengths.ContainsKey(sKey) Then nFieldLen = FieldLengths.Item(sKey)
 
             If nFieldLen > 0 And nFieldLen < Len(sValue) Then
-                sValue = CStr(Microsoft.VisualBasic.Left(sValue, nFieldLen))
+                sValue = Microsoft.VisualBasic.Left(sValue, nFieldLen)
             End If
 
             Try
@@ -446,8 +445,7 @@ Public Class NeighDatabase
     Private Sub ClearCheckBoxes()
         Dim Ndx As Integer
         Dim Tags() As String = Nothing
-        Dim szCurrentForm As String
-        szCurrentForm = CStr(MyUtil.GetNeighSection(frmMain.szMajorForm, Nothing, Tags))
+        MyUtil.GetNeighSection(frmMain.szMajorForm, Nothing, Tags)
 
         For Ndx = 0 To Tags.GetUpperBound(0)
             If InStr(Tags(Ndx), ":") > 0 Then
@@ -496,7 +494,7 @@ Public Class NeighDatabase
             ' The comparison ignores case and truncates the Id to NeighNameLen, as stored keys
             ' are. Two Ids that share their first 50 characters therefore find the same
             ' record.
-            Search = UCase(records.Fields(szNeigh).Value) = UCase(CStr(Microsoft.VisualBasic.Left(rec.Id, NeighNameLen)))
+            Search = UCase(records.Fields(szNeigh).Value) = UCase(Microsoft.VisualBasic.Left(rec.Id, NeighNameLen))
         End If
         ' After a miss past the last key, step back so both cursors sit on a real row. A miss
         ' before the end leaves them on the following record.

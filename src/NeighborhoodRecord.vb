@@ -263,7 +263,7 @@ Public Class NeighborhoodRecord : Implements IComparable, ICloneable
         ' Returns the value for the given key.
         '*****************************************
         If Fields.ContainsKey(Key) Then
-            Return CStr(Fields.Item(Key))
+            Return Fields.Item(Key)
         Else
             Return ""
         End If

@@ -385,13 +385,11 @@ Friend Class frmMain
         Dim myIfx() As String
         Dim myData As String
         Dim myComment As String
-        Dim myFieldBlob As String
         Dim myCommentTag As String
 
         myData = ""
         myComment = ""
         myRec.FieldBlob = ""
-        myFieldBlob = ""
 
         lblStatus.Text = "Getting neighborhood information from " & AppraisalApp
 
@@ -406,11 +404,9 @@ Friend Class frmMain
                 Exit Sub
             End If
 
-            myFieldBlob = myDDE.Request("UserID")
-            myRec.Appraiser = myFieldBlob
+            myRec.Appraiser = myDDE.Request("UserID")
             myRec.DateModified = CStr(Today)
-            myFieldBlob = myDDE.Request("Offscrn|NeighDBID")
-            myRec.Id = myFieldBlob
+            myRec.Id = myDDE.Request("Offscrn|NeighDBID")
 
             myField = New String() {}
             myIfx = New String() {}
@@ -569,7 +565,7 @@ Friend Class frmMain
                         End If
                         myTagField = ""
                         If Me.IFXToField.ContainsKey(myData) Then
-                            myTagField = CStr(IFXToField(myData))
+                            myTagField = IFXToField(myData)
                         End If
                         myCommentTag = ""
                         If IFXToComment.ContainsKey(myData) Then
