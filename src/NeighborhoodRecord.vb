@@ -9,16 +9,8 @@ Public Class NeighborhoodRecord : Implements IComparable, ICloneable
     '*****************************************************************************
 
     Public Const NBR_IDLEN As Integer = 20
-    ''' <summary>
-    ''' Read skips the city using NBR_IDLEN, so these two widths must stay equal (both 20) or every
-    ''' later field is misaligned.
-    ''' </summary>
     Public Const NBR_CITYLEN As Integer = 20
     Public Const NBR_DESCLEN As Integer = 120
-    ''' <summary>
-    ''' Read and Write use the literal widths 5, 9 and 3 while ReadAndConvert uses these constants,
-    ''' so the two must be changed together.
-    ''' </summary>
     Public Const APRNAMELEN As Integer = 5
     Public Const NEIGHDATELEN As Integer = 9
     Public Const NBR_FORMNAMELEN As Integer = 3
@@ -405,16 +397,16 @@ Public Class NeighborhoodRecord : Implements IComparable, ICloneable
             Id = MyUtil.ReadString(File, NBR_IDLEN)
             Dim Len As Integer
             Dim strCity As String
-            strCity = MyUtil.ReadString(File, NBR_IDLEN) '*HARD*
+            strCity = MyUtil.ReadString(File, NBR_CITYLEN)
             ' The city is no longer stored in a separate field, but encoded along with the other
             ' field data, so we can just read these bytes and ignore them
 
             Description = MyUtil.ReadString(File, NBR_DESCLEN)
-            Appraiser = MyUtil.ReadString(File, 5) '*HARD*
+            Appraiser = MyUtil.ReadString(File, APRNAMELEN)
             ' Non-date text is stored as 12/31/1899 by the property setter.
-            DateModified = MyUtil.ReadString(File, 9) '*HARD*
+            DateModified = MyUtil.ReadString(File, NEIGHDATELEN)
             If bReadForm Then
-                FormName = MyUtil.ReadString(File, 3) '*HARD*
+                FormName = MyUtil.ReadString(File, NBR_FORMNAMELEN)
             End If
             ' Read the length and the data
             Len = MyUtil.ReadInt16(File)
@@ -443,10 +435,10 @@ Public Class NeighborhoodRecord : Implements IComparable, ICloneable
         ' in the blob.
         MyUtil.WriteString(File, GetField("CITY"), NBR_CITYLEN)
         MyUtil.WriteString(File, Description, NBR_DESCLEN)
-        MyUtil.WriteString(File, Appraiser, 5)
-        MyUtil.WriteString(File, DateModified, 9)
+        MyUtil.WriteString(File, Appraiser, APRNAMELEN)
+        MyUtil.WriteString(File, DateModified, NEIGHDATELEN)
         If bWriteForm Then
-            MyUtil.WriteString(File, FormName, 3)
+            MyUtil.WriteString(File, FormName, NBR_FORMNAMELEN)
         End If
         ' CShort throws OverflowException if the blob exceeds 32767 characters.
         MyUtil.WriteInt16(File, CShort(Len(FieldBlob)))
@@ -491,7 +483,7 @@ Public Class NeighborhoodRecord : Implements IComparable, ICloneable
             Dim lngPos As Integer
 
             Id = MyUtil.ReadString(inData, position, NBR_IDLEN)
-            strCity = MyUtil.ReadString(inData, position, NBR_IDLEN)
+            strCity = MyUtil.ReadString(inData, position, NBR_CITYLEN)
             Description = MyUtil.ReadString(inData, position, NBR_DESCLEN)
             Appraiser = MyUtil.ReadString(inData, position, APRNAMELEN)
             DateModified = MyUtil.ReadString(inData, position, NEIGHDATELEN)
