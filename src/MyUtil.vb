@@ -422,7 +422,7 @@ ErrorHandler:
         Cmd = "Open"
         strPath = ""
         Params = ""
-        Result = ShellExecute(hWnd, Cmd, File, strPath, Params, SW_SHOWNORMAL)
+        Result = ShellExecute(hWnd, Cmd, File, Params, strPath, SW_SHOWNORMAL)
 
         ' ShellExecute reports errors as small values.
         If Result < 32 Then
